@@ -138,9 +138,9 @@ Public Class frmDlgBtnsFontColorEX
         ' If neither radio is checked, the up sample is used.
         wTarget_lbl = IIf(radDN.Checked = True, lblSmpDN, lblSmpUP)
         If rbt文字の色.Checked = True Then
-            o色見本.set_CurMainColor(, , ⅩColor構造体_to_色値(wTarget_lbl.ForeColor))
+            o色見本.CurMainColor() = ⅩColor構造体_to_色値(wTarget_lbl.ForeColor)
         Else
-            o色見本.set_CurMainColor(, , ⅩColor構造体_to_色値(wTarget_lbl.BackColor))
+            o色見本.CurMainColor() = ⅩColor構造体_to_色値(wTarget_lbl.BackColor)
         End If
     End Sub
     Private Sub btn下へコピー_Click(sender As Object, e As EventArgs) Handles btn下へコピー.Click
@@ -227,7 +227,7 @@ Public Class frmDlgBtnsFontColorEX
 
     Private Sub o色見本Del()
         If o色見本 IsNot Nothing Then
-            Call o色見本.Make_Del(2, , , , , )
+            Call o色見本.Make_Del(2, Nothing, 0, 0, 0, 0)
         End If
         If o色見本 IsNot Nothing Then
             o色見本 = Nothing
