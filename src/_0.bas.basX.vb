@@ -226,8 +226,14 @@ Module XBas
     Public Function ⅩControlNameStr(ByVal rCont As Control) As String
         Return rCont.Name
     End Function
+    ''' <summary>
+    ''' Inserts s at the caret and leaves the caret after it, even when a handler of TextChanged
+    ''' moved the selection.
+    ''' </summary>
     Public Function aaggTextBoxAddStr(ByVal rTextBox As TextBox, ByVal s As String, ByVal rFocus As Boolean) As Boolean
+        Dim wPos As Integer = rTextBox.SelectionStart + Len(s)
         rTextBox.SelectedText = s
+        rTextBox.Select(Math.Min(wPos, rTextBox.TextLength), 0)
         If rFocus Then rTextBox.Focus()
         Return True
     End Function

@@ -32,10 +32,10 @@ Public Class 五clsAppINI
     Private Const cChr7 As String = Chr(7)
     Private Const cCutChar1 As String = ":" & cChr7
     Private Const cCutChar2 As String = ":" & cChr7 & cChr7
-    Private Const cCutChar3 As String = cChr7
-    Private Const cCutChar4 As String = cChr7
+    Private Const cCutChar3 As String = Chr(6)
+    Private Const cCutChar4 As String = Chr(5)
     Private Const cCutChar1310 As String = ":" & cChr7
-    Private Const cCutEnd As String = cChr7
+    Private Const cCutEnd As String = vbCrLf
     '----------------------------------------------------
     '   ［注意］"\||"で始まれば古いバージョンのフォーマット
     '       したがって文字位置サーチの意味に気をつける

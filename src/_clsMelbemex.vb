@@ -376,7 +376,8 @@ Public Class 五clsMelbemex
                         Dim rFontSize As Single = Math.Max(10, Math.Min(22, Val(rsss(2))))
                         Dim rStyle As FontStyle = IIf(rsss(3), FontStyle.Bold, FontStyle.Regular) Or TBOX.Font.Italic Or TBOX.Font.Underline
                         gggbol = Ⅹコントロールフォント変更(TBOX, rFontName, rFontSize, rStyle)
-
+                        mTBOXSTDc背 = Val(rsss(4)) : mTBOXSTDc字 = Val(rsss(5)) : mTBOXIMEc背 = Val(rsss(6)) : mTBOXIMEc字 = Val(rsss(7))
+                        TBOX_ImeModeChanged(Nothing, Nothing)
                     End If
 
                     '部品

@@ -1,0 +1,67 @@
+Public Class MainTests
+    <Fact>
+    Public Sub StartsLaidOutInDictionaryMode()
+        Using f As frmMelbemex = StartMain()
+            Dim k As 五clsMelbemex = KBOX(f)
+            Assert.Equal("辞書", k.MelbemexMode)
+            Assert.True(CType(Field(k, "KCHG"), 五clsButtons).ButtonPushUpDown(1))
+            Assert.EndsWith("( .NET Framework  VB )", f.Text)
+            Assert.True(CType(Field(k, "KBOD"), 五clsButtons).Width > 300)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MainKeysTypeTheirCaptionAndRightClickBreaksTheLine()
+        Using f As frmMelbemex = StartMain()
+            Dim k As 五clsMelbemex = KBOX(f)
+            Dim tbox As TextBox = Field(k, "TBOX")
+            CType(Field(k, "KCHG"), 五clsButtons).ButtonPushUpDown(2) = True
+            ClickKey(k, 12)
+            Invoke(k, "KBOD_BtnClick", 0, vbCrLf)
+            ClickKey(k, 1)
+            Assert.Equal("き" & vbCrLf & "あ", tbox.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KanjiIndexOpensTheListOfEachReadingKey()
+        Using f As frmMelbemex = StartMain()
+            Dim k As 五clsMelbemex = KBOX(f)
+            Dim kbod As 五clsButtons = Field(k, "KBOD")
+            CType(Field(k, "KCHG"), 五clsButtons).ButtonPushUpDown(7) = True
+            For Each kv In {(11, "カ0"), (12, "カ1"), (13, "カ2"), (28, "シ2"), (30, "シ4")}
+                ClickKey(k, kv.Item1)
+                Assert.Equal(kv.Item2, k.MelbemexMode)
+                Assert.Equal(Left(TextKanji2Byte(kv.Item2), 1), kbod.CellButtonText(1))
+                Assert.Equal("+", kbod.CellButtonText(100))
+                ClickKey(k, 99)
+                Assert.Equal("漢", k.MelbemexMode)
+            Next
+            ClickKey(k, 13)
+            ClickKey(k, 2)
+            Assert.Equal(Mid(TextKanji2Byte("カ2"), 2, 1), CType(Field(k, "TBOX"), TextBox).Text)
+            ClickKey(k, 100)
+            ClickKey(k, 100)
+            Assert.Equal("あ", k.MelbemexMode)
+            Assert.True(CType(Field(k, "KCHG"), 五clsButtons).ButtonPushUpDown(2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SettingsComeBackOnTheNextStart()
+        Dim f As frmMelbemex = StartMain()
+        Dim k As 五clsMelbemex = KBOX(f)
+        f.SetBounds(40, 30, 700, 640)
+        Invoke(k, "ooDlgFontColor_設定メニューがクリックされました", False, "●メインボタンに設定", "", 4, False, &HFF, 1, 2, 3)
+        Invoke(k, "ooDlgFontColor_設定メニューがクリックされました", False, "●テキストボックスに設定", "", 2, False, &HFF00, 0, &HFFFF40, 0)
+        f.Close()
+
+        Using f2 As frmMelbemex = ShowMain()
+            Dim k2 As 五clsMelbemex = KBOX(f2)
+            Assert.Equal(New Rectangle(40, 30, 700, 640), f2.Bounds)
+            Assert.Equal(&HFF00, Field(k2, "mTBOXSTDc背"))
+            Assert.Equal(Color.Lime.ToArgb, CType(Field(k2, "TBOX"), TextBox).BackColor.ToArgb)
+            Assert.Equal(&HFF, Field(k2, "KBODcurUB"))
+        End Using
+    End Sub
+End Class
