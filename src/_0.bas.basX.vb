@@ -424,11 +424,12 @@ Module XBas
         End Try
     End Function
     ''' <summary>
-    ''' Hands a file to the system's handler for its type, or shows a folder. Returns True when the
-    ''' handler was started.
+    ''' Hands a file to the system's handler for its type, or shows a folder: the desktop's opener
+    ''' (xdg-open) on Unix, the shell elsewhere. Returns True when the handler was started.
     ''' </summary>
     Public Function ⅩFileRunOrFolderShow(ByVal rOwnerHandle As IntPtr, ByVal rMode As Integer, ByVal rPath As String,
                                         ByVal rArgs As String, ByVal rWorkFolder As String, ByVal rVerb As String) As Boolean
+        If Environment.OSVersion.Platform = PlatformID.Unix Then Return Process.Start("xdg-open", """" & rPath & """") IsNot Nothing
         Dim psi As New ProcessStartInfo(rPath, rArgs) With {.UseShellExecute = True, .WorkingDirectory = rWorkFolder, .Verb = rVerb}
         Return Process.Start(psi) IsNot Nothing
     End Function
