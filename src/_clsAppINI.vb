@@ -32,6 +32,8 @@ Public Class 五clsAppINI
     Private Const cChr7 As String = Chr(7)
     Private Const cCutChar1 As String = ":" & cChr7
     Private Const cCutChar2 As String = ":" & cChr7 & cChr7
+    ' Each level has its own separator, so that one level's split leaves the next intact: an entry
+    ' a line, its fields cut by Chr(5), a sub-entry's items by Chr(6), and values by ":" & Chr(7).
     Private Const cCutChar3 As String = Chr(6)
     Private Const cCutChar4 As String = Chr(5)
     Private Const cCutChar1310 As String = ":" & cChr7
