@@ -3,8 +3,8 @@ Friend Class 五clsColorSet2311
 
 #Region "Windows DLL Functions & @Const @Type"
     ''' <summary>
-    ''' The field order left, top, right, bottom must stay as is, because the user32 calls read the
-    ''' structure by position.
+    ''' Left, top, right, bottom, as in Windows' RECT. The stand-ins of the user32 and gdi32
+    ''' functions that the class calls, in stubs/Win32Gdi.vb, read the fields by name.
     ''' </summary>
     <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential)> _
     Public Structure RECT
@@ -14,23 +14,6 @@ Friend Class 五clsColorSet2311
         Dim bbb As Integer
     End Structure
 
-    Private Declare Function GetDC Lib "user32" (ByVal hwnd As Integer) As Integer
-    Private Declare Function ReleaseDC Lib "user32" (ByVal hwnd As Integer, ByVal hDC As Integer) As Integer
-    Private Declare Function SetRect Lib "user32" (ByRef lpRect As RECT, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer) As Integer
-    Private Declare Function CopyRect Lib "user32" (ByRef lpDestRect As RECT, ByRef lpSourceRect As RECT) As Integer
-    Private Declare Function InflateRect Lib "user32" (ByRef lpRect As RECT, ByVal X As Integer, ByVal Y As Integer) As Integer
-    Private Declare Function IsRectEmpty Lib "user32" (ByRef lpRect As RECT) As Integer
-    Private Declare Function SetRectEmpty Lib "user32" (ByRef lpRect As RECT) As Integer
-    Private Declare Function FillRect Lib "user32" (ByVal hDC As Integer, ByRef lpRect As RECT, ByVal hBrush As Integer) As Integer
-    Private Declare Function FrameRect Lib "user32" (ByVal hDC As Integer, ByRef lpRect As RECT, ByVal hBrush As Integer) As Integer
-
-    Private Declare Function SelectObject Lib "gdi32" (ByVal hDC As Integer, ByVal hObject As Integer) As Integer
-    Private Declare Function DeleteObject Lib "gdi32" (ByVal hObject As Integer) As Integer
-    Private Declare Function CreateSolidBrush Lib "gdi32" (ByVal crColor As Integer) As Integer
-
-    Private Declare Function GetSysColor Lib "user32" (ByVal nIndex As Integer) As Integer
-
-    Private Declare Function GetPixel Lib "gdi32" (ByVal hDC As Integer, ByVal X As Integer, ByVal Y As Integer) As Integer
 #End Region
 
     Public Enum ColorChangeMode
@@ -270,7 +253,7 @@ Friend Class 五clsColorSet2311
                     m選択枠の設定原因 = False
                     rr = True
                 Else
-                    rr = zzDrawMain(CInt(hDC))
+                    rr = zzDrawMain(CLng(hDC))
                 End If
                 ' The HDC is released before the PictureBox repaints from the bitmap.
                 g.ReleaseHdc(hDC)
@@ -749,7 +732,7 @@ Friend Class 五clsColorSet2311
         End Try
     End Function
 #End Region
-    Private Function zzDrawMain(ByVal hDC As Integer) As Boolean
+    Private Function zzDrawMain(ByVal hDC As Long) As Boolean
         Static xA(10000) As Integer
         Dim r枠Rect As RECT
         Dim rrr As Integer
@@ -1120,7 +1103,7 @@ L0:
     ''' into that one and leaves it open. It always ends by placing the selection frame, which
     ''' leaves m選択枠の設定原因 True.
     ''' </summary>
-    Private Function zzグラデ領域描画すぐに(ByRef hdc As Integer, ByVal Up状態 As Boolean) As Boolean
+    Private Function zzグラデ領域描画すぐに(ByRef hdc As Long, ByVal Up状態 As Boolean) As Boolean
         If mPCB Is Nothing Then Return False
         If mPCB.Image Is Nothing Then Return False
         Dim rr As Boolean = False
@@ -1132,7 +1115,7 @@ L0:
                 bbb = True
                 g = System.Drawing.Graphics.FromImage(mPCB.Image)
                 If g Is Nothing = False Then
-                    hdc = CInt(g.GetHdc())
+                    hdc = CLng(g.GetHdc())
                 End If
             End If
             If hdc Then
@@ -1213,7 +1196,7 @@ L0:
         If g Is Nothing = False Then
             Dim hdc As IntPtr = g.GetHdc()
             If hdc <> IntPtr.Zero Then
-                bbb = zzBtnDraw(CInt(hdc), Up状態, ボタンID, CurColor, Not Me.Enabled)
+                bbb = zzBtnDraw(CLng(hdc), Up状態, ボタンID, CurColor, Not Me.Enabled)
                 g.ReleaseHdc(hdc)
             End If
             g.Flush()
@@ -1226,7 +1209,7 @@ L0:
     ''' Pressed buttons show the complement of the color. The frame width is 1/12 of the shorter
     ''' side, at least 1. When disabled the fill is lightened and no frame is drawn.
     ''' </summary>
-    Private Function zzBtnDraw(ByVal hdc As Integer, ByVal Up状態 As Boolean, ByVal ボタンID As Integer, ByVal MainColor As Integer, ByVal 色をぼかす As Boolean) As Boolean
+    Private Function zzBtnDraw(ByVal hdc As Long, ByVal Up状態 As Boolean, ByVal ボタンID As Integer, ByVal MainColor As Integer, ByVal 色をぼかす As Boolean) As Boolean
         If hdc = 0 Then Return False
         Dim kakudaiWD_Y As Integer = Math.Max(1, Math.Min(ⅩRect幅(mRects(ボタンID)), ⅩRect高(mRects(ボタンID))) \ 12)
 
@@ -1467,7 +1450,7 @@ L0:
     ''' Draws LineWD one-pixel frames, each shrunk 1 px inward. The box comes from
     ''' left/top/width/height when all are valid, otherwise from rc.
     ''' </summary>
-    Private Function ⅩFrameDraw(ByVal hdc As Integer, ByRef rc As RECT, ByVal Color As Integer, ByVal LineWD As Integer, ByVal 枠の内包rect左 As Integer, ByVal 枠の内包rect上 As Integer, ByVal 枠の内包rect幅 As Integer, ByVal 枠の内包rect高 As Integer, ByVal 色をぼかす_Enabled_Off As Boolean) As Boolean
+    Private Function ⅩFrameDraw(ByVal hdc As Long, ByRef rc As RECT, ByVal Color As Integer, ByVal LineWD As Integer, ByVal 枠の内包rect左 As Integer, ByVal 枠の内包rect上 As Integer, ByVal 枠の内包rect幅 As Integer, ByVal 枠の内包rect高 As Integer, ByVal 色をぼかす_Enabled_Off As Boolean) As Boolean
         If hdc = 0 Then Return False
         If LineWD < 1 Then Return False
 
@@ -1548,7 +1531,7 @@ L0:
         End If
         Return (IsRectEmpty(wRect) = 0)
     End Function
-    Private Function ⅩRectDraw(ByVal hdc As Integer, ByRef rc As RECT, ByVal color As Integer, ByVal left As Integer, ByVal top As Integer, ByVal wd As Integer, ByVal ht As Integer, ByVal 色をぼかす_Enabled_Off As Boolean) As Boolean
+    Private Function ⅩRectDraw(ByVal hdc As Long, ByRef rc As RECT, ByVal color As Integer, ByVal left As Integer, ByVal top As Integer, ByVal wd As Integer, ByVal ht As Integer, ByVal 色をぼかす_Enabled_Off As Boolean) As Boolean
         If hdc = 0 Then Return False
 
         Dim rr As Boolean = False

@@ -64,4 +64,42 @@ Public Class DialogTests
             Assert.Equal("Melbemex|バージョン 1.0.0.0|Copyright © Melbemex", shown)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub WindowColourDialogGivesTheWindowThePickedColour()
+        Using f As frmMelbemex = StartMain()
+            Dim picked, sample As Color
+            OnDialog(Of frmDlgBtnsFontColorEX)(Sub(d)
+                                                    picked = ClickPicker(d, 0)
+                                                    sample = d.lblSmpUP.BackColor
+                                                    d.btnUpDNに設定.PerformClick()
+                                                End Sub)
+            Invoke(KBOX(f), "ウインドウの色の設定_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({picked.ToArgb, picked.ToArgb}, {sample.ToArgb, f.BackColor.ToArgb})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RightClickOnAnEditKeyColoursThatKeyAloneUntilItGoesBack()
+        Using f As frmMelbemex = StartMain()
+            Dim kedt As 五clsButtons = Field(KBOX(f), "KEDT")
+            Dim colours As Func(Of Integer, Integer) = Function(i)
+                                                           Dim ub, uf, db, df As Integer
+                                                           kedt.CellColorExGetSet(0, i, ub, uf, db, df, False)
+                                                           Return ub
+                                                       End Function
+            Dim title As String = "", picked As Color, setTo() As Integer = {}
+            OnDialog(Of frmDlgBtnsFontColorEX)(Sub(d)
+                                                    title = d.Text
+                                                    picked = ClickPicker(d, 2)
+                                                    d.btnUpDNに設定.PerformClick()
+                                                    setTo = {colours(2), colours(3)}
+                                                    d.btn標準に戻す.PerformClick()
+                                                End Sub)
+            Invoke(kedt.ControlBase, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, kedt.CellLeftByIndex(2) + 2, kedt.CellTopByIndex(2) + 2, 0))
+            Assert.Equal("セルボタンの色を個別に設定", title)
+            Assert.Equal({ColorTranslator.ToOle(picked), -1}, setTo)
+            Assert.Equal(-1, colours(2))
+        End Using
+    End Sub
 End Class

@@ -55,4 +55,19 @@ Friend Module TestBas
                             End Sub
         tm.Start()
     End Sub
+
+    ''' <summary>
+    ''' A click a quarter into part n of the dialog's colour picker (0 the grid, 1 to 4 the strips)
+    ''' as its picture box reports it; answers the colour that the picker shows there.
+    ''' </summary>
+    Friend Function ClickPicker(ByVal d As frmDlgBtnsFontColorEX, ByVal n As Integer) As Color
+        Dim pcb As PictureBox = d.Controls.OfType(Of PictureBox).First
+        Dim r As 五clsColorSet2311.RECT = CType(Field(Field(d, "o色見本"), "mRects"), 五clsColorSet2311.RECT())(n)
+        Dim p As New Point((3 * r.lll + r.rrr) \ 4, (3 * r.ttt + r.bbb) \ 4)
+        d.Refresh()
+        Dim shown As Color = CType(pcb.Image, Bitmap).GetPixel(p.X, p.Y)
+        Invoke(pcb, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+        Invoke(pcb, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+        Return shown
+    End Function
 End Module
