@@ -64,4 +64,58 @@ Public Class MainTests
             Assert.Equal(&HFF, Field(k2, "KBODcurUB"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DelAndBsDeleteAroundTheCaretALineBreakAsOne()
+        Using f As frmMelbemex = StartMain()
+            Dim k As 五clsMelbemex = KBOX(f)
+            Dim tbox As TextBox = Field(k, "TBOX")
+            tbox.Text = "あいう" & vbCrLf & "か" & vbCrLf & "さ"
+            tbox.Select(3, 0)
+            Invoke(k, "KEDT_BtnClick", 11, "DEL")
+            Assert.Equal("あいうか" & vbCrLf & "さ", tbox.Text)
+            tbox.Select(6, 0)
+            Invoke(k, "KEDT_BtnClick", 10, "BS")
+            Invoke(k, "KEDT_BtnClick", 10, "BS")
+            Assert.Equal("あいうさ", tbox.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ResizingAndTheSplitterLayTheGroupsOutAgain()
+        Using f As frmMelbemex = StartMain()
+            Dim k As 五clsMelbemex = KBOX(f)
+            Dim sprt As SplitContainer = Field(k, "SPRT")
+            Dim kbod As 五clsButtons = Field(k, "KBOD")
+            Dim fills As Action = Sub()
+                                      Assert.InRange(sprt.Panel2.ClientSize.Width - (kbod.Left + kbod.Width), 0, 12)
+                                      Assert.InRange(sprt.Panel2.ClientSize.Height - (kbod.Top + kbod.Height), 0, 12)
+                                  End Sub
+            f.Size = New Size(f.Width + 200, f.Height + 100)
+            Invoke(f, "OnResizeEnd", EventArgs.Empty)
+            fills()
+            sprt.SplitterDistance += 80
+            fills()
+            Assert.Equal(sprt.Panel1.ClientSize.Height, CType(Field(k, "TBOX"), TextBox).Height)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextDroppedOnTheTextBoxGoesInAtTheCaretCutTo1000()
+        Using f As frmMelbemex = StartMain()
+            Dim tbox As TextBox = Field(KBOX(f), "TBOX")
+            tbox.Text = "ab"
+            tbox.Select(1, 0)
+            Dim drop = Function(data As DataObject)
+                           Dim e As New DragEventArgs(data, 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
+                           Invoke(tbox, "OnDragOver", e)
+                           Invoke(tbox, "OnDragDrop", e)
+                           Return e.Effect
+                       End Function
+            Assert.Equal(DragDropEffects.None, drop(New DataObject(DataFormats.Bitmap, New Bitmap(1, 1))))
+            Assert.Equal("ab", tbox.Text)
+            Assert.Equal(DragDropEffects.Copy, drop(New DataObject(DataFormats.UnicodeText, New String("x"c, 1200))))
+            Assert.Equal("a" & New String("x"c, 1000) & "b", tbox.Text)
+        End Using
+    End Sub
 End Class
