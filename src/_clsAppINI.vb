@@ -343,6 +343,8 @@ Public Class 五clsAppINI
         End If
 
         mIniData(lll) = rData
+        ' The data differs from the file now, so the next save writes it.
+        mファイル保存済み = False
         zzDataSaveIn_mIniDataAry = True
     End Function
 
@@ -643,7 +645,7 @@ L0:
                         cur = CStr(IIf(Open0_Save1 = 1, IIf(.Checked, "1", "0"), ""))
                         str = zzData(Open0_Save1, cAppIniValue, aryTMP, cur)
                         If Open0_Save1 = 0 Then
-                            If str <> "" Then .Checked = (str = "1")
+                            If str <> cCutChar1 Then .Checked = (str = "1")
                         Else
                             max = max + 1
                             aryTMP(max) = Left(str, 30000)
@@ -658,7 +660,7 @@ L0:
                         cur = CStr(IIf(Open0_Save1 = 1, IIf(.Checked, "1", "0"), ""))
                         str = zzData(Open0_Save1, cAppIniValue, aryTMP, cur)
                         If Open0_Save1 = 0 Then
-                            If str <> "" Then .Checked = (str = "1")
+                            If str <> cCutChar1 Then .Checked = (str = "1")
                         Else
                             max = max + 1
                             aryTMP(max) = Left(str, 30000)
@@ -817,7 +819,7 @@ L0:
                 cur = ""
             End If
 
-            str = zzData(Open0_Save1, cAppIniFontSize, sss, cur)
+            str = zzData(Open0_Save1, cAppIniFontDataAll, sss, cur)
             If Open0_Save1 = 0 Then             'OpenFrom
 
                 If str <> cCutChar1 Then gggbol = aaggFontStrChange(0, cont, str, 8, 256)

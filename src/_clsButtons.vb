@@ -412,6 +412,7 @@ Public Class 五clsButtons
             Next
             If brsFILL IsNot Nothing Then brsFILL.Dispose()
             If brsText IsNot Nothing Then brsText.Dispose()
+            sf.Dispose()
             gDraw.Dispose()
             mPct.Refresh()
             ' Keeps the in-place editor and its OK button over their cell after a redraw,
@@ -1088,7 +1089,7 @@ Public Class 五clsButtons
         End Set
     End Property
 
-    Friend Function FontGetSet(ByVal Get0_Set1 As Int32, ByVal rwFontName As String, ByVal rwFontSize As Single, ByVal rwBold As Boolean) As Boolean
+    Friend Function FontGetSet(ByVal Get0_Set1 As Int32, ByRef rwFontName As String, ByRef rwFontSize As Single, ByRef rwBold As Boolean) As Boolean
         Try
             Dim wFont As System.Drawing.Font = mPct.Font
             Select Case Get0_Set1
@@ -1099,7 +1100,7 @@ Public Class 五clsButtons
                 Case Else
                     If rwFontName = "" Then rwFontName = mPct.Font.Name
                     Dim Sty As FontStyle
-                    Sty = IIf(rwBold = True, FontStyle.Bold, FontStyle.Regular) Or wFont.Italic Or wFont.Underline
+                    Sty = IIf(rwBold = True, FontStyle.Bold, FontStyle.Regular) Or (wFont.Style And (FontStyle.Italic Or FontStyle.Underline))
                     Dim minV As Int32
                     minV = min(mDT(1).rcag.Width, mDT(1).rcag.Height)
                     ' A size of 0 means the size is derived from the smaller side of a cell: 90 x
@@ -1140,6 +1141,8 @@ Public Class 五clsButtons
                 If bdrew(sx) = True Then gggbol = Draw(sx)
             Next
         End If
+        mCurBtn = OnIndex
+        Return OnIndex
     End Function
 
     Private Sub mPct_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles mPct.DragOver
@@ -1195,7 +1198,7 @@ Public Class 五clsButtons
             End If
         End If
         mTipIndex = 0 : mTipStr = ""
-        If mBtnTipTextUse = True And e.Button = Windows.Forms.MouseButtons.Right Then
+        If mBtnTipTextUse = True And mTipText IsNot Nothing And e.Button = Windows.Forms.MouseButtons.Right Then
             Dim wIndex As Int32 = zzGetIndex(worX, worY)
             If wIndex = 0 Then Exit Sub
             With mDT(wIndex)
@@ -1377,7 +1380,9 @@ Public Class 五clsButtons
     ''' </summary>
     Private Sub mPct_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles mPct.MouseMove
         If mLblCurText.Visible = False Then Exit Sub
-        If mTipText.Visible = True Then Exit Sub
+        If mTipText IsNot Nothing Then
+            If mTipText.Visible = True Then Exit Sub
+        End If
         Dim wx As Int32 = e.X, wy As Int32 = e.Y
         Dim wIndex As Int32 = zzGetIndex(wx, wy)
         If wIndex = 0 Then Exit Sub

@@ -187,6 +187,7 @@ Friend Class 五clsColorSet2311
                     End If
 
                     If mPCB IsNot Nothing Then
+                        If mPCB.Image IsNot Nothing Then mPCB.Image.Dispose()
                         mPCB.Dispose()
                         mPCB = Nothing
                     End If
@@ -234,8 +235,9 @@ Friend Class 五clsColorSet2311
                         mPCB.Image = Nothing
                     End If
                     mPCB.Image = New Bitmap(wd, ht)
-                    ' A new bitmap must get a full draw, so the skip flag is cleared.
+                    ' A new bitmap must get a full draw, so the skip flags are cleared.
                     m選択枠の設定原因 = False
+                    m描画呼び出し原因 = 0
                     s画像作成回数 += 1
                 End If
             Case 3
@@ -259,6 +261,7 @@ Friend Class 五clsColorSet2311
                 g.ReleaseHdc(hDC)
                 mPCB.Refresh()
             End If
+            g.Dispose()
         End If
         Return rr
     End Function
@@ -376,7 +379,8 @@ Friend Class 五clsColorSet2311
                     hDC = 0
                 End If
                 If (ccc = cLineColor) = False And ccc >= 0 Then
-                    ccc = MouseEvent_SUB(rDown1_Move2_Up3, X, Y, ccc)
+                    ' A release inside the grid is applied once, below, from the coordinates.
+                    If rDown1_Move2_Up3 <> 3 Or Not ⅩRect内にXY座標がある(X, Y, mRects(0)) Then ccc = MouseEvent_SUB(rDown1_Move2_Up3, X, Y, ccc)
                     ' Down and move return the picked color here. On up the flow continues so the
                     ' release handling below still runs.
                     If rDown1_Move2_Up3 <> 3 Then Return ccc
@@ -1170,6 +1174,7 @@ L0:
                         g.ReleaseHdc(CType(hdc, IntPtr))
                     End If
                     g.Flush()
+                    g.Dispose()
                     hdc = 0
                 End If
             End If
@@ -1200,6 +1205,7 @@ L0:
                 g.ReleaseHdc(hdc)
             End If
             g.Flush()
+            g.Dispose()
         End If
         mPCB.Refresh()
         Return bbb

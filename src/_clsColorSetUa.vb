@@ -105,7 +105,8 @@ Public Class 五clsColorSetUa
             ' Assigning the property to itself runs the setter now that loading is done, so the
             ' strips and marker are drawn for the start colour.
             Me.CboxCurMainColor() = Me.CboxCurMainColor()
-            Return True
+            ' zzMake disposes and clears the PictureBox when sizing fails.
+            Return (Me.mPCB IsNot Nothing)
         Else
             Return False
         End If
@@ -299,6 +300,7 @@ Public Class 五clsColorSetUa
                 m枠 = Nothing
             End If
             If mPCB IsNot Nothing Then
+                If mPCB.Image IsNot Nothing Then mPCB.Image.Dispose()
                 mPCB.Dispose()
                 mPCB = Nothing
             End If
@@ -379,6 +381,7 @@ Public Class 五clsColorSetUa
                 gg.ReleaseHdc(hdc)
                 Me.mPCB.Refresh()
             End If
+            gg.Dispose()
             '-------------------------------------------------
         End If
         Return wRET
@@ -543,7 +546,8 @@ Public Class 五clsColorSetUa
                     ccc = Color_to_INT(cp)
                     ' Gap pixels and negative values are not colours, so they are skipped.
                     If ccc <> cLineColor And ccc >= 0 Then
-                        ccc = MouseEvent_SUB(rDown1_Move2_Up3, X, Y, ccc)
+                        ' A release inside the grid is applied once, below, from the cell position.
+                        If rDown1_Move2_Up3 <> 3 Or Not ⅩRect内にXY座標がある(X, Y, mRects(0)) Then ccc = MouseEvent_SUB(rDown1_Move2_Up3, X, Y, ccc)
                         ' Down and move return the picked colour. Release falls through to the
                         ' click handling below.
                         If rDown1_Move2_Up3 <> 3 Then Return ccc
@@ -755,6 +759,7 @@ Public Class 五clsColorSetUa
                     If wOldColor <> mCurMainColor Or mEventMouseUp Then
                         RaiseEvent OnCboxMainColorChanged(mCurMainColor, mCurMainColor, mChaneMode, mEventMouseUp)
                     End If
+                    If mChaneMode = EnmColorChangeMode.パネルモード234チェンジ Then mChaneMode = EnmColorChangeMode.外部からの設定
                 End If
                 ' The current colour follows every accepted main colour.
                 Me.CboxCurColor = mCurMainColor
@@ -802,6 +807,7 @@ Public Class 五clsColorSetUa
                             zz前回MainPich = CboxMainPich234
                         End If
                         RaiseEvent OnCboxColorChanged(mCurMainColor, mCurColor, mChaneMode, mEventMouseUp)
+                        If mChaneMode = EnmColorChangeMode.パネルモード234チェンジ Then mChaneMode = EnmColorChangeMode.外部からの設定
                     End If
                 End If
             End If
@@ -1325,6 +1331,7 @@ Public Class 五clsColorSetUa
                         gg.ReleaseHdc(CType(hdc, IntPtr))
                     End If
                     gg.Flush()
+                    gg.Dispose()
                     hdc = 0
                 End If
             End If
@@ -1363,6 +1370,7 @@ Public Class 五clsColorSetUa
                 gg.ReleaseHdc(windc)
             End If
             gg.Flush()
+            gg.Dispose()
         End If
         Me.mPCB.Refresh()
         Return wwb

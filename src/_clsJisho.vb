@@ -976,6 +976,8 @@ err_Renamed:
                         mJWD(ID).wd(wx + 1) = aaggリストボックスのテキスト(lst, wx)
                     Next
                     lst.Items.Clear()
+                    ' The sort may move entries, so the key index is built again.
+                    Call zJishokeyIndexSet(ID)
                 End If
                 mJWD(ID).dosort = False
             End If
@@ -1032,7 +1034,7 @@ err_Renamed:
 err_size:
 
         ms = "辞書ファイルのサイズが" & c13 & Format(500, "") & "Ｋ文字を超えています" & c13
-        ms = ms & lErr & c13 & "は保存できません"
+        ms = ms & zJishoFileName(ID) & c13 & "は保存できません"
         wx = MsgBox(ms, MsgBoxStyle.Exclamation, "辞書ファイルサイズオーバー")
         Return ""
 err_Renamed:

@@ -374,7 +374,7 @@ Public Class 五clsMelbemex
                         ' Size is clamped to 10 to 22, the range of the five sizes the font dialog
                         ' offers, so a saved 30 loads as 22.
                         Dim rFontSize As Single = Math.Max(10, Math.Min(22, Val(rsss(2))))
-                        Dim rStyle As FontStyle = IIf(rsss(3), FontStyle.Bold, FontStyle.Regular) Or TBOX.Font.Italic Or TBOX.Font.Underline
+                        Dim rStyle As FontStyle = IIf(rsss(3), FontStyle.Bold, FontStyle.Regular) Or (TBOX.Font.Style And (FontStyle.Italic Or FontStyle.Underline))
                         gggbol = Ⅹコントロールフォント変更(TBOX, rFontName, rFontSize, rStyle)
                         mTBOXSTDc背 = Val(rsss(4)) : mTBOXSTDc字 = Val(rsss(5)) : mTBOXIMEc背 = Val(rsss(6)) : mTBOXIMEc字 = Val(rsss(7))
                         TBOX_ImeModeChanged(Nothing, Nothing)
@@ -1482,7 +1482,7 @@ JJJEXIT:
         If UpFalse_DownTrue Then MelbemexMode = BtnText
         If UpFalse_DownTrue Then m漢字モード = (BtnText = "漢")
 
-        zInpSwChange(KCHG, Index, BtnText)
+        If UpFalse_DownTrue Then zInpSwChange(KCHG, Index, BtnText)
 
         If UpFalse_DownTrue Then
             If MelbemexMode = tag辞書 Then
@@ -1509,8 +1509,9 @@ JJJEXIT:
     End Sub
 
     ''' <summary>
-    ''' In 辞書 mode, all four KBOD colours, KCHG cell 1 and the dictionary take the Down colours of
-    ''' the 辞書 button. In other modes they take the stored KBOD colours.
+    ''' In 辞書 mode all four KBOD colours take the Down colours of the 辞書 button; in other modes
+    ''' they take the stored KBOD colours. The 辞書 button's own colours are then read back into the
+    ''' same variables for the dictionary, which shows Down in read mode and Up in edit mode.
     ''' </summary>
     Private Sub KBOD_tag辞書_OnOff_ColorSet(ByVal rReadTrue_EditFalse As Boolean)
         Dim rBackColorUP, rForeColorUP, rBackColorDN, rForeColorDN As Integer
@@ -1666,6 +1667,7 @@ JJJEXIT:
                     mParent.ContextMenuStrip = Nothing
             End Select
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -1793,7 +1795,7 @@ JJJEXIT:
 
             Case FCmnuText5
                 With TBOX.Font
-                    Dim rStyle As FontStyle = IIf(rwFontBold, FontStyle.Bold, FontStyle.Regular) Or .Italic Or .Underline
+                    Dim rStyle As FontStyle = IIf(rwFontBold, FontStyle.Bold, FontStyle.Regular) Or (.Style And (FontStyle.Italic Or FontStyle.Underline))
                     Dim rFontSize As Single = 10
                     Select Case rwFontSizeIdx_0_4
                         Case 0

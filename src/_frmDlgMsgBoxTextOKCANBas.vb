@@ -8,9 +8,9 @@ Module 四frmDlgMsgBoxTextOKCANBas
         Try
             Dim frm As New 四frmDlgMsgBoxTextOKCAN
             Dim RET = frm.aaDlgShow1(rShow0_False_Show1_True, rOK_0_OKCAN_1, rOwner, rMsgBoxWndText, MsgStr, rBackColor, rForeColor, rFontSize, フォント名)
-            ' Disposed only when the flag requested modal display; a modeless form is still open
-            ' when aaDlgShow1 returns.
-            If rShow0_False_Show1_True Then frm.Dispose()
+            ' Disposed when it was shown modal, as the flag or OK/Cancel asks; a modeless form is
+            ' still open when aaDlgShow1 returns.
+            If rShow0_False_Show1_True Or rOK_0_OKCAN_1 = 1 Then frm.Dispose()
             Return RET
         Catch ex As Exception
             ' Failure reports False, the same as Cancel.

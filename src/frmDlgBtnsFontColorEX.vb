@@ -44,6 +44,9 @@ Public Class frmDlgBtnsFontColorEX
                 btn標準に戻す.Visible = False
                 lblSmpDN.Visible = False
             End If
+            ' Checking a radio that is already checked raises nothing, and the up sample may have
+            ' just changed, so the picker loads the selected sample's colour here.
+            Call radDN_radUP_rbt文字の色_rbt背景の色_CheckedChanged_COM()
             ' This runs after the empty-name block, so rEnabled標準に戻す alone decides this button's
             ' visibility.
             btn標準に戻す.Visible = rEnabled標準に戻す

@@ -22,12 +22,20 @@ Public Class DictionaryTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub EditedEntryIsSavedWithABackupAndFoundAfterAReload()
+    ''' <summary>
+    ''' A new folder holding a copy of the か dictionary.
+    ''' </summary>
+    Private Shared Function JishoFolder() As String
         Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath, "melbemex-jisho")
         If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
         IO.Directory.CreateDirectory(folder)
         IO.File.Copy(IO.Path.Combine(ⅩAppフォルダ名(), "JishoTexts", "標準-か.txt"), IO.Path.Combine(folder, "標準-か.txt"))
+        Return folder
+    End Function
+
+    <Fact>
+    Public Sub EditedEntryIsSavedWithABackupAndFoundAfterAReload()
+        Dim folder As String = JishoFolder()
 
         Using f As frmMelbemex = StartMain()
             Dim jisho As 五clsJisho = Field(KBOX(f), "JISHO")
@@ -55,6 +63,25 @@ Public Class DictionaryTests
             CType(Field(jisho, "mJiText"), TextBox).Text = "かい"
             Assert.Equal({"会", "貝", "階", "海", "下"}, Words(jisho.辞書ListBox))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnEntryMovedBySortingIsFoundByTheNextEdit()
+        Dim folder As String = JishoFolder()
+        Using f As frmMelbemex = StartMain()
+            Dim jisho As 五clsJisho = Field(KBOX(f), "JISHO")
+            jisho.JishoFileFolder = folder
+            jisho.JishoModeCange(False, False)
+            For Each kv In {("かかと", "踵"), ("かがく", "科学"), ("かがく", "化学")}
+                CType(Field(jisho, "mJiText"), TextBox).Text = kv.Item1
+                jisho.辞書ListBox.SelectedIndex = jisho.辞書ListBox.Items.Count - 1
+                CType(Field(jisho, "mJiEditText"), TextBox).Text = kv.Item2
+                Invoke(jisho, "mJiEditbtns_Click", 0)
+                jisho.SaveAllChangedFile()
+            Next
+        End Using
+        Dim lines() As String = IO.File.ReadAllLines(IO.Path.Combine(folder, "標準-か.txt"))
+        Assert.Equal({"かがく,科学,化学,"}, lines.Where(Function(l) l.StartsWith("かがく,")))
     End Sub
 
     <Fact>

@@ -16,6 +16,7 @@ Public Class MainTests
             Dim k As 五clsMelbemex = KBOX(f)
             Dim tbox As TextBox = Field(k, "TBOX")
             CType(Field(k, "KCHG"), 五clsButtons).ButtonPushUpDown(2) = True
+            Invoke(k, "KCHG_StaticStateChanged", 3, "ア", False, False)
             ClickKey(k, 12)
             Invoke(k, "KBOD_BtnClick", 0, vbCrLf)
             ClickKey(k, 1)
@@ -63,6 +64,30 @@ Public Class MainTests
             Assert.Equal(Color.Lime.ToArgb, CType(Field(k2, "TBOX"), TextBox).BackColor.ToArgb)
             Assert.Equal(&HFF, Field(k2, "KBODcurUB"))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub SettingsFileIsWrittenAgainAfterAChangeAndLeavesABoxWithNoValue()
+        Dim folder As String = IO.Path.GetTempPath
+        Dim file As String = IO.Path.Combine(folder, "melbemex-ini.AppIni")
+        If IO.File.Exists(file) Then IO.File.Delete(file)
+        Dim fm As New Form With {.Name = "frmTest"}
+        Dim saved As New CheckBox With {.Name = "chkSaved"}, unsaved As New CheckBox With {.Name = "chkUnsaved", .Checked = True}
+        Dim ini As New 五clsAppINI
+        ini.SetIniFileName(folder, "melbemex-ini")
+        ini.OpenSaveString(1, "k", fm, "1")
+        ini.IniFileSaveDo()
+        ini.OpenSaveString(1, "k", fm, "2")
+        ini.OpenSaveMain(1, "m", fm, 0, saved, 五clsAppINI.cAppIniValue)
+        ini.IniFileSaveDo()
+
+        Dim ini2 As New 五clsAppINI, s As String = ""
+        ini2.SetIniFileName(folder, "melbemex-ini")
+        ini2.OpenSaveString(0, "k", fm, s)
+        ini2.OpenSaveMain(0, "m", fm, 0, unsaved, 五clsAppINI.cAppIniValue)
+        Assert.Equal("2", s)
+        Assert.True(unsaved.Checked)
+        fm.Dispose()
     End Sub
 
     <Fact>
