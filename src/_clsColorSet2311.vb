@@ -407,16 +407,15 @@ Friend Class 五clsColorSet2311
                     ElseIf ⅩRect内にXY座標がある(X, Y, mRects(6)) Then
                         iii = GradationPich + 1
                         is6_Plich_1_2_3 = True
-                        ' mChaneMode is 3 while GradationPich changes, so the events raised by its
-                        ' CurMainColor reassignment report グラデーションチェンジ. The step cycles 1 → 2 → 3
-                        ' → 1.
-                        Me.mChaneMode = 3
+                        ' mChaneMode is グラデーションチェンジ while GradationPich changes, so the events
+                        ' raised by its CurMainColor reassignment report it. The step cycles 1 → 2 → 3 → 1.
+                        Me.mChaneMode = ColorChangeMode.グラデーションチェンジ
                         If iii > 3 Then
                             GradationPich = 1
                         Else
                             GradationPich = iii
                         End If
-                        Me.mChaneMode = 0
+                        Me.mChaneMode = ColorChangeMode.外部からの設定
                     End If
                 Else
                     If (sDownBtn = 5) Or (sDownBtn = 6) Then gggbol = zzBtnDrawInImageすぐに(True, sDownBtn)
@@ -433,7 +432,7 @@ Friend Class 五clsColorSet2311
                 End If
                 ' Reset so later external sets report mode 0 and no mouse-up.
                 mEventMouseUp = False
-                mChaneMode = 0
+                mChaneMode = ColorChangeMode.外部からの設定
             End If
             sDown = False
             sDownX = X
@@ -443,8 +442,8 @@ Friend Class 五clsColorSet2311
     End Function
     ''' <summary>
     ''' Applies a picked point. The grid sets the main color, and through it the current color; a
-    ''' strip sets only the current color. mChaneMode is 1 only during the setter call, so the
-    ''' events report マウス移動あるいはキー入力.
+    ''' strip sets only the current color. mChaneMode is マウス移動あるいはキー入力 only during the setter
+    ''' call, so the events report it.
     ''' </summary>
     Private Function MouseEvent_SUB(ByVal rDown1_Move2_Up3 As Integer, ByVal X As Integer, ByVal Y As Integer, ByVal ccc As Integer) As Integer
         Dim r1 As Boolean
@@ -465,14 +464,14 @@ Friend Class 五clsColorSet2311
                     ' top-left of that cell, and passing them on keeps the setter from snapping
                     ' again.
                     ccc2 = zzColorValGetSetXY(1, ccc, X, Y, iii, cccBGR)
-                    mChaneMode = 1
+                    mChaneMode = ColorChangeMode.マウス移動あるいはキー入力
                     Me.CurMainColor(iii, cccBGR) = ccc2
-                    mChaneMode = 0
+                    mChaneMode = ColorChangeMode.外部からの設定
                 ElseIf r2 Then
                     ccc2 = ccc
-                    mChaneMode = 1
+                    mChaneMode = ColorChangeMode.マウス移動あるいはキー入力
                     Me.CurColor = ccc
-                    mChaneMode = 0
+                    mChaneMode = ColorChangeMode.外部からの設定
                 End If
                 m描画呼び出し原因 = 0
             End If
@@ -607,9 +606,9 @@ Friend Class 五clsColorSet2311
             Return (mCellPichX)
         End Get
         Set(ByVal value As Integer)
-            ' The upper bound is 4000 / MainPich234³ converted to Integer: 500, 148 and 62 for 2,
-            ' 3 and 4.
-            mCellPichX = Ⅹ数値範囲Int(2, 4000 / (MainPich234 * MainPich234 * MainPich234), value)
+            ' The upper bound is cサイズ最大 / MainPich234³ converted to Integer: 500, 148 and 62 for
+            ' 2, 3 and 4.
+            mCellPichX = Ⅹ数値範囲Int(2, cサイズ最大 / (MainPich234 * MainPich234 * MainPich234), value)
         End Set
     End Property
     Private Property CellPichY As Integer
@@ -617,7 +616,7 @@ Friend Class 五clsColorSet2311
             Return (mCellPichY)
         End Get
         Set(ByVal value As Integer)
-            mCellPichY = Ⅹ数値範囲Int(2, 4000 / (MainPich234 * MainPich234 * MainPich234), value)
+            mCellPichY = Ⅹ数値範囲Int(2, cサイズ最大 / (MainPich234 * MainPich234 * MainPich234), value)
         End Set
     End Property
 
