@@ -81,34 +81,34 @@ Public Class 五clsAppINI
         End If
     End Function
 
-    Public Function aa置換文字を実行(ByVal ファイルopen1_ファイルsave2 As Integer, ByRef www As String) As Boolean
+    Public Function aa置換文字を実行(ByVal ファイルopen1_ファイルsave2 As Integer, ByRef rText As String) As Boolean
         Dim str1 As String
         Dim str2 As String
         Dim i As Integer
-        Dim lllen As Integer
-        Dim llllen As Integer
-        Dim kkkk As Integer
-        For kkkk = 1 To UBound(m置換文字列) - 1 Step 2
+        Dim wFindLen As Integer
+        Dim wNewLen As Integer
+        Dim wIndex As Integer
+        For wIndex = 1 To UBound(m置換文字列) - 1 Step 2
             If ファイルopen1_ファイルsave2 = 1 Then
-                str1 = m置換文字列(kkkk + 1)
-                str2 = m置換文字列(kkkk)
+                str1 = m置換文字列(wIndex + 1)
+                str2 = m置換文字列(wIndex)
             Else
-                str1 = m置換文字列(kkkk)
-                str2 = m置換文字列(kkkk + 1)
+                str1 = m置換文字列(wIndex)
+                str2 = m置換文字列(wIndex + 1)
             End If
-            lllen = Len(str1)
-            llllen = Len(str2)
+            wFindLen = Len(str1)
+            wNewLen = Len(str2)
             i = 1
-            Do While i < Len(www)
-                i = InStr(i, www, str1, vbBinaryCompare)
+            Do While i < Len(rText)
+                i = InStr(i, rText, str1, vbBinaryCompare)
                 If i > 0 Then
-                    www = Left(www, i - 1) & str2 & Mid(www, i + lllen)
-                    i = i + llllen
+                    rText = Left(rText, i - 1) & str2 & Mid(rText, i + wFindLen)
+                    i = i + wNewLen
                 Else
                     Exit Do
                 End If
             Loop
-        Next kkkk
+        Next wIndex
         Return True
     End Function
 
@@ -215,10 +215,10 @@ Public Class 五clsAppINI
         zzIniDataReset = True
     End Function
 
-    Private Function zzアプリパス文字列を_置換(ByVal open1_save2 As Integer, ByRef www As String) As Boolean
-        Dim ooo As String = mAppFolderPath          'アプリケーションパス
-        Dim uuu As String = UCase(ooo)              'アプリケーションパス 大文字
-        Dim lng As Integer = Len(ooo)               '対象パス長
+    Private Function zzアプリパス文字列を_置換(ByVal open1_save2 As Integer, ByRef rText As String) As Boolean
+        Dim wAppPath As String = mAppFolderPath          'アプリケーションパス
+        Dim wAppPathUC As String = UCase(wAppPath)       'アプリケーションパス 大文字
+        Dim lng As Integer = Len(wAppPath)               '対象パス長
         Dim lng2 As Integer = Len(cAppPath置換文字列oldver)    '置換目標古い文字列長　cAppPath置換文字列oldver
         Dim lng3 As Integer = Len(cAppPath置換文字列2022)    '置換目標最新文字列長
         Dim i As Integer
@@ -226,20 +226,20 @@ Public Class 五clsAppINI
             Select Case open1_save2
                 Case 1  'File Open
                     i = 1
-                    Do While i < Len(www)
-                        i = InStr(i, www, cAppPath置換文字列2022, vbBinaryCompare)
+                    Do While i < Len(rText)
+                        i = InStr(i, rText, cAppPath置換文字列2022, vbBinaryCompare)
                         If i > 0 Then
-                            www = Left(www, i - 1) & ooo & Mid(www, i + lng3)
+                            rText = Left(rText, i - 1) & wAppPath & Mid(rText, i + lng3)
                             i = i + lng
                         Else
                             Exit Do
                         End If
                     Loop
                     i = 1
-                    Do While i < Len(www)
-                        i = InStr(i, www, cAppPath置換文字列oldver, vbBinaryCompare)
+                    Do While i < Len(rText)
+                        i = InStr(i, rText, cAppPath置換文字列oldver, vbBinaryCompare)
                         If i > 0 Then
-                            www = Left(www, i - 1) & ooo & Mid(www, i + lng2)
+                            rText = Left(rText, i - 1) & wAppPath & Mid(rText, i + lng2)
                             i = i + lng
                         Else
                             Exit Do
@@ -247,20 +247,20 @@ Public Class 五clsAppINI
                     Loop
                 Case Else  'File Save
                     i = 1
-                    Do While i < Len(www)
-                        i = InStr(i, www, ooo, vbBinaryCompare)
+                    Do While i < Len(rText)
+                        i = InStr(i, rText, wAppPath, vbBinaryCompare)
                         If i > 0 Then
-                            www = Left(www, i - 1) & cAppPath置換文字列2022 & Mid(www, i + lng)
+                            rText = Left(rText, i - 1) & cAppPath置換文字列2022 & Mid(rText, i + lng)
                             i = i + lng3
                         Else
                             Exit Do
                         End If
                     Loop
                     i = 1
-                    Do While i < Len(www)
-                        i = InStr(i, www, uuu, vbBinaryCompare)
+                    Do While i < Len(rText)
+                        i = InStr(i, rText, wAppPathUC, vbBinaryCompare)
                         If i > 0 Then
-                            www = Left(www, i - 1) & cAppPath置換文字列2022 & Mid(www, i + lng)
+                            rText = Left(rText, i - 1) & cAppPath置換文字列2022 & Mid(rText, i + lng)
                             i = i + lng3
                         Else
                             Exit Do
@@ -302,18 +302,18 @@ Public Class 五clsAppINI
 
     Public Function FormSizeDataSetOnReSize(ByRef rForm As System.Windows.Forms.Form) As Boolean
         Try
-            Dim rrff As Windows.Forms.Form
+            Dim wForm As Windows.Forms.Form
             If TypeOf rForm Is System.Windows.Forms.Form Then
-                rrff = DirectCast(rForm, System.Windows.Forms.Form)
+                wForm = rForm
             Else
                 Return False
             End If
-            If rrff.WindowState <> 0 Then '通常以外
+            If wForm.WindowState <> 0 Then '通常以外
                 FormSizeDataSetOnReSize = False
                 Exit Function
             Else
-                mWndOldSizeStr = CStr(rrff.Left) & cCutChar1 & CStr(rrff.Top) & cCutChar1 & _
-                                CStr(rrff.Width) & cCutChar1 & CStr(rrff.Height) & cCutChar1
+                mWndOldSizeStr = CStr(wForm.Left) & cCutChar1 & CStr(wForm.Top) & cCutChar1 & _
+                                CStr(wForm.Width) & cCutChar1 & CStr(wForm.Height) & cCutChar1
                 FormSizeDataSetOnReSize = True
             End If
         Catch
@@ -355,8 +355,7 @@ Public Class 五clsAppINI
                                         ByRef rAddExStr As String, ByRef wHedentry As String) As System.Windows.Forms.Form
         If rKeyStr = "" Then Return Nothing
         If rForm Is Nothing Then Return Nothing
-        Dim rrff As System.Windows.Forms.Form = rForm
-        wHedentry = "■■■" & rrff.Name & IIf(rAddExStr <> "", "*" & rAddExStr, "") & "-" & rKeyStr & "■■■"
+        wHedentry = "■■■" & rForm.Name & IIf(rAddExStr <> "", "*" & rAddExStr, "") & "-" & rKeyStr & "■■■"
         Return rForm
     End Function
 
@@ -517,7 +516,7 @@ L0:
         Dim targentry As String
         Dim windowstate As String
         Dim oldpossize As String
-        Dim kkkk As String
+        Dim wSubStr As String
         Dim aryCont() As String = {""}
 
         If rwForm Is Nothing Then Return ""
@@ -561,8 +560,8 @@ L0:
 
         If Open0_Save1 = 1 Then     'File Save
             ReDim Preserve aryCont(max)
-            kkkk = zzSubAryRW(Open0_Save1, ary, targentry, cCutChar3, aryCont)
-            If kkkk <> "" Then curstr = curstr & kkkk & cCutChar4
+            wSubStr = zzSubAryRW(Open0_Save1, ary, targentry, cCutChar3, aryCont)
+            If wSubStr <> "" Then curstr = curstr & wSubStr & cCutChar4
         Else
             curstr = "OK"
         End If
@@ -585,7 +584,7 @@ L0:
         Dim max As Integer
         Dim aryTMP() As String = {""}
         Dim ary2() As String = {""}
-        Dim ooo As Boolean
+        Dim wNotMenuItem As Boolean
 
         zzStdRW = 2
         If rForm Is Nothing Then
@@ -602,9 +601,9 @@ L0:
             Exit Function
         End If
         If TypeOf contt Is System.Windows.Forms.ToolStripMenuItem Then
-            ooo = False
+            wNotMenuItem = False
         Else
-            ooo = True
+            wNotMenuItem = True
         End If
         HedEntry = "■" & ⅩControlNameStr(contt) & "■"
         If Open0_Save1 = 0 Then 'File Open
@@ -617,7 +616,7 @@ L0:
         gggint = CInt(zzStdPropRW(Open0_Save1, rOpCode, cAppIniCaption, Nothing, contt, aryTMP, max))
         gggint = CInt(zzStdPropRW(Open0_Save1, rOpCode, cAppIniVisible, Nothing, contt, aryTMP, max))
         gggint = CInt(zzStdPropRW(Open0_Save1, rOpCode, cAppIniEnabled, Nothing, contt, aryTMP, max))
-        If ooo Then
+        If wNotMenuItem Then
             gggint = CInt(zzStdPropRW(Open0_Save1, rOpCode, cAppIniBackColor, Nothing, contt, aryTMP, max))
             gggint = CInt(zzStdPropRW(Open0_Save1, rOpCode, cAppIniForeColor, Nothing, contt, aryTMP, max))
             gggint = CInt(zzSizePropRW(Open0_Save1, rOpCode, contt, aryTMP, max))
@@ -802,7 +801,7 @@ L0:
                             ByVal cont As System.Windows.Forms.Control, _
                             ByRef sss() As String, ByRef max As Integer) As Boolean
         Try
-            Dim xxx As Integer = CInt(cont.Font.Size)
+            Dim wFontSize As Integer = CInt(cont.Font.Size)
         Catch
             Return False
         End Try
@@ -813,8 +812,8 @@ L0:
             Dim tmp As String = "*"
 
             If Open0_Save1 = 1 Then             'SaveTo
-                Dim ssttrr As String = ""
-                If aaggFontStrChange(1, cont, ssttrr, 8, 256) Then cur = ssttrr
+                Dim wFontStr As String = ""
+                If aaggFontStrChange(1, cont, wFontStr, 8, 256) Then cur = wFontStr
             Else    'OpenFrom or Modify no Operation
                 cur = ""
             End If
@@ -1021,11 +1020,11 @@ L0:
 
         If Open0_Save1 = 0 Then 'Open
             ReDim sss(0)
-            Dim help As Integer = Ⅹ文を先頭に持つ文を配列から探す(ary, Subentry, True)
-            If help > 0 Then
-                Dim ssttrr As String = Mid(ary(help), Len(Subentry) + 1)
-                Dim xxx As Integer = Ⅹ文をカットして配列にする(ssttrr, scut, sss, False)
-                Return CStr(xxx)
+            Dim wIndex As Integer = Ⅹ文を先頭に持つ文を配列から探す(ary, Subentry, True)
+            If wIndex > 0 Then
+                Dim wRest As String = Mid(ary(wIndex), Len(Subentry) + 1)
+                Dim wCount As Integer = Ⅹ文をカットして配列にする(wRest, scut, sss, False)
+                Return CStr(wCount)
             End If
         Else                    'Save
             If UBound(sss) < 1 Then Return ""
@@ -1038,11 +1037,11 @@ L0:
                             ByRef sss() As String, ByRef rCurData As String) As String
 
         Dim str As String = "<" & Hex(rOpEnumConst) & ">"
-        Dim help As Integer
+        Dim wIndex As Integer
         If Open0_Save1 = 0 Then     'Open
-            help = Ⅹ文を先頭に持つ文を配列から探す(sss, str, True)
-            If help > 0 Then
-                Return Mid(sss(help), Len(str) + 1)
+            wIndex = Ⅹ文を先頭に持つ文を配列から探す(sss, str, True)
+            If wIndex > 0 Then
+                Return Mid(sss(wIndex), Len(str) + 1)
             Else
                 Return cCutChar1
             End If

@@ -94,12 +94,12 @@ Public Class 五clsButtons
             Dim wstr As String
             If Open0_Save1 = 0 Then
 
-                Dim imax As Int32, wmax As Int32
+                Dim wCell As Int32, wPartCount As Int32
                 Dim wvalues() As String = {""}
-                Dim ikはいちいちや As Int32 : ikはいちいちや = Ⅹ文をカットして配列にする(dstr, ":", wvalues, False)
+                Dim wCount As Int32 : wCount = Ⅹ文をカットして配列にする(dstr, ":", wvalues, False)
                 ' Fewer than seven fields cannot hold the font and the shared colours, so nothing
                 ' is loaded. Fields are read from index 1, so wvalues(1) is the font name.
-                If ikはいちいちや < 7 Then
+                If wCount < 7 Then
                     Return rtnStr
                 End If
                 ooDlgColorFont_フォント名とサイズと色を設定してください(wvalues(1), Val(wvalues(2)), CBool(wvalues(3)), Val(wvalues(4)), Val(wvalues(5)), Val(wvalues(6)), Val(wvalues(7)))
@@ -108,21 +108,21 @@ Public Class 五clsButtons
                 For sIndex = 1 To mDTmax
                     gggint = CellColorExGetSet(1, sIndex, -1, -1, -1, -1, False)
                 Next
-                Dim setsuji() As String = {""}
-                For sIndex = 8 To ikはいちいちや
-                    wmax = Ⅹ文をカットして配列にする(wvalues(sIndex), "*", setsuji, False)
+                Dim wParts() As String = {""}
+                For sIndex = 8 To wCount
+                    wPartCount = Ⅹ文をカットして配列にする(wvalues(sIndex), "*", wParts, False)
                     ' A full entry carries the index and four colours. Loading one switches
                     ' per-cell colours on.
-                    If wmax = 5 Then
-                        imax = Val(setsuji(1))
-                        If imax > 0 And imax <= mDTmax Then
+                    If wPartCount = 5 Then
+                        wCell = Val(wParts(1))
+                        If wCell > 0 And wCell <= mDTmax Then
                             mCellColorSetEnabled = True
-                            gggint = CellColorExGetSet(1, imax, Val(setsuji(2)), Val(setsuji(3)), Val(setsuji(4)), Val(setsuji(5)), False)
+                            gggint = CellColorExGetSet(1, wCell, Val(wParts(2)), Val(wParts(3)), Val(wParts(4)), Val(wParts(5)), False)
                         End If
-                    ElseIf sIndex > 8 And wmax = 2 Then
-                        imax = Val(setsuji(1))
-                        If imax > 1 And imax <= mDTmax Then
-                            gggint = CellColorExGetSet(1, imax, mDT(1).UB, mDT(1).UF, mDT(1).DB, mDT(1).DF, False)
+                    ElseIf sIndex > 8 And wPartCount = 2 Then
+                        wCell = Val(wParts(1))
+                        If wCell > 1 And wCell <= mDTmax Then
+                            gggint = CellColorExGetSet(1, wCell, mDT(1).UB, mDT(1).UF, mDT(1).DB, mDT(1).DF, False)
                         End If
                     End If
                 Next
@@ -290,8 +290,8 @@ Public Class 五clsButtons
         Dim iRtn As Int32 = 0
         If AllText = "" Or CellTextLen < 1 Then Return 0
         Dim work As String
-        Dim ikはいちいちや As Int32 : ikはいちいちや = Len(AllText)
-        For ix = 1 To ikはいちいちや Step CellTextLen
+        Dim wLen As Int32 : wLen = Len(AllText)
+        For ix = 1 To wLen Step CellTextLen
             iRtn = iRtn + 1
             work = Mid(AllText, ix, CellTextLen)
             If mDoTrimText = True Then
@@ -1046,12 +1046,12 @@ Public Class 五clsButtons
     ''' </summary>
     Private Function zzFontSizePercent_to_0_4(ByVal SizeToIndex_0_IndexToSize_1 As Int32, ByVal SizeOrIndex As Int32) As Int32
         Dim rV As Single = 1.15 '^計算
-        Dim raizo As Single = 35
-        Dim i1 As Int32 = raizo * (rV ^ 1)
-        Dim i2 As Int32 = raizo * (rV ^ 2)
-        Dim i3 As Int32 = raizo * (rV ^ 3)
-        Dim i4 As Int32 = raizo * (rV ^ 4)
-        Dim i5 As Int32 = raizo * (rV ^ 5)
+        Dim rBase As Single = 35
+        Dim i1 As Int32 = rBase * (rV ^ 1)
+        Dim i2 As Int32 = rBase * (rV ^ 2)
+        Dim i3 As Int32 = rBase * (rV ^ 3)
+        Dim i4 As Int32 = rBase * (rV ^ 4)
+        Dim i5 As Int32 = rBase * (rV ^ 5)
         Select Case SizeToIndex_0_IndexToSize_1
             Case 0
                 If SizeOrIndex > i4 Then Return 4

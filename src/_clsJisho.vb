@@ -380,7 +380,7 @@ Public Class 五clsJisho
 
     Private Sub mJiText_TextChanged(sender As Object, e As EventArgs) Handles mJiText.TextChanged
         On Error GoTo err_Renamed
-        Dim blendlong As Int32, h As String
+        Dim wCount As Int32, h As String
         Dim hng() As String = {""}
         ' This must run before the list is rebuilt, so the previous key's empty entry is dropped
         ' first.
@@ -394,9 +394,9 @@ Public Class 五clsJisho
                 ' Clearing the text raises TextChanged again with "", which leaves the list empty.
                 mJiText.Text = ""
             Else
-                If JishoWordAryGet(h, hng, blendlong) Then
+                If JishoWordAryGet(h, hng, wCount) Then
                     ' Element 1 holds the key itself, and the words start at 2.
-                    For i32 As Int32 = 2 To blendlong
+                    For i32 As Int32 = 2 To wCount
                         mJiList.Items.Add(hng(i32))
                     Next i32
                 End If
@@ -957,8 +957,8 @@ err_Renamed:
         Dim wx, wcx, wi32 As Int32
         Dim wx32, ms As String, msg As String
         Dim wBackFile As String
-        Dim wdashU As String
-        wdashU = ""
+        Dim wResult As String
+        wResult = ""
         Dim lErr As String = ""
         On Error GoTo err_Renamed
         If ID < 1 Then Return ""
@@ -1025,12 +1025,12 @@ err_Renamed:
                 ' tried again by the next AllSave.
                 If ⅩFileTextSave(lErr, wx32) Then
                     mJWD(ID).change = False
-                    wdashU = lErr
+                    wResult = lErr
                 End If
             End If
             wx32 = ""
         End If
-        Return wdashU
+        Return wResult
 err_size:
 
         ms = "辞書ファイルのサイズが" & c13 & Format(500, "") & "Ｋ文字を超えています" & c13
@@ -1150,8 +1150,8 @@ err_Renamed:
 
         If mJiEditText.Visible = False Then Exit Sub
         With mJiList
-            Dim Temp_int1 As Int32 = .ItemHeight * (.SelectedIndex - .TopIndex)
-            If Temp_int1 <> mJiEditText.Top Then
+            Dim wEditTop As Int32 = .ItemHeight * (.SelectedIndex - .TopIndex)
+            If wEditTop <> mJiEditText.Top Then
                 If mJiEditText.Visible = True Then
                     Call zmJiEditText_OnOff(False) : mJiList.Refresh()
                     If mListBoxShowFirstLineIndex <> .TopIndex Then mListBoxShowFirstLineIndex = .TopIndex : mJiList.Invalidate()
@@ -1231,19 +1231,19 @@ err_Renamed:
 
         mJiEditText.Visible = mJiEditTextVisible
         If mJiEditTextVisible = True Then
-            Dim Temp_int1, Temp_int2, Temp_int3, Temp_int4 As Int32
+            Dim wTop, wBtnWidth, wBtnHeight, wLastWidth As Int32
             With mJiEditText
-                Temp_int1 = .Bottom
-                Temp_int2 = .Width \ 3 ' 3分の1
-                Temp_int3 = .Height + 12
-                Temp_int4 = .Width - Temp_int2 - Temp_int2
+                wTop = .Bottom
+                wBtnWidth = .Width \ 3 ' 3分の1
+                wBtnHeight = .Height + 12
+                wLastWidth = .Width - wBtnWidth - wBtnWidth
 
-                If Temp_int1 + Temp_int3 > mJiList.ClientRectangle.Height Then Temp_int1 = .Top - Temp_int3
+                If wTop + wBtnHeight > mJiList.ClientRectangle.Height Then wTop = .Top - wBtnHeight
             End With
 
-            mJiEditBtnADD.SetBounds(0, Temp_int1, Temp_int2, Temp_int3, BoundsSpecified.All)
-            mJiEditBtnDEL.SetBounds(Temp_int2, Temp_int1, Temp_int2, Temp_int3, BoundsSpecified.All)
-            mJiEditBtnCAN.SetBounds(Temp_int2 + Temp_int2, Temp_int1, Temp_int4, Temp_int3, BoundsSpecified.All)
+            mJiEditBtnADD.SetBounds(0, wTop, wBtnWidth, wBtnHeight, BoundsSpecified.All)
+            mJiEditBtnDEL.SetBounds(wBtnWidth, wTop, wBtnWidth, wBtnHeight, BoundsSpecified.All)
+            mJiEditBtnCAN.SetBounds(wBtnWidth + wBtnWidth, wTop, wLastWidth, wBtnHeight, BoundsSpecified.All)
         Else
 
             mJiEditText.Top = -100
@@ -1382,16 +1382,16 @@ err_Renamed:
 
         With mJiListBig
             If .Visible = False Then Exit Sub
-            Dim wTop, Temp_width, Temp_height, itemBigyoso32, Ctln32 As Int32
+            Dim wTop, wWidth, wHeight, wColumns, wFontSize As Int32
             wTop = mJiText.Top
-            Temp_width = mJiListBig.Parent.ClientRectangle.Width
-            Temp_height = mJiListBig.Parent.ClientRectangle.Height - wTop
-            mJiListBig.SetBounds(0, wTop, Temp_width, Temp_height, BoundsSpecified.All)
+            wWidth = mJiListBig.Parent.ClientRectangle.Width
+            wHeight = mJiListBig.Parent.ClientRectangle.Height - wTop
+            mJiListBig.SetBounds(0, wTop, wWidth, wHeight, BoundsSpecified.All)
             ' Example: 40 items, a client height of 300 and ItemHeight 20 give 15 rows and 1 + 45
             ' \ 15 = 4 columns. A width of 800 then gives 200 per column, limited to between 6 and
             ' 20 times the font size.
-            itemBigyoso32 = 1 + (.Items.Count + 5) \ (.ClientRectangle.Height \ .ItemHeight) : Ctln32 = .Font.Size
-            .ColumnWidth = Ⅹ数値範囲Int(Ctln32 * 6, Ctln32 * 20, (.ClientRectangle.Width \ itemBigyoso32))
+            wColumns = 1 + (.Items.Count + 5) \ (.ClientRectangle.Height \ .ItemHeight) : wFontSize = .Font.Size
+            .ColumnWidth = Ⅹ数値範囲Int(wFontSize * 6, wFontSize * 20, (.ClientRectangle.Width \ wColumns))
             mJiListBigCloseBtn.SetBounds(2, 2 + wTop, .ColumnWidth * 0.8, .ItemHeight * 2, BoundsSpecified.All)
             mJiListBig.Visible = True
             mJiListBigCloseBtn.Visible = True

@@ -344,21 +344,21 @@ Public Class 五clsMelbemex
 
         Try
 
-            Dim mFRRR As String = ""
+            Dim wResult As String = ""
             If Open0_Save1 = 0 Then
                 '+++++読み込み+++++
                 Dim rCapStr() As String = {""}
                 ' Loading runs only when the string splits into exactly ten fields. Anything else
                 ' leaves every setting as it is.
                 If Ⅹ文をカットして配列にする(dstr, SDIV4, rCapStr, False) = 10 Then
-                    Dim rsss() As String = {""}
-                    Dim rCount As Integer = Ⅹ文をカットして配列にする(rCapStr(1), SDIV3, rsss, False)
+                    Dim wValues() As String = {""}
+                    Dim rCount As Integer = Ⅹ文をカットして配列にする(rCapStr(1), SDIV3, wValues, False)
                     Try
                         ' The two values are the window back and fore colours. The empty group
                         ' name makes the colour handler apply them to the window.
                         If rCount = 2 Then
                             '色
-                            Call ooDlgCellColor_色を設定してください("", 0, CInt(Val(rsss(1))), CInt(Val(rsss(2))), 0, 0)
+                            Call ooDlgCellColor_色を設定してください("", 0, CInt(Val(wValues(1))), CInt(Val(wValues(2))), 0, 0)
                         End If
 
                         ' The distance is kept until the next SizeChange applies it, since the
@@ -368,15 +368,15 @@ Public Class 五clsMelbemex
                     Catch ex As Exception
                     End Try
 
-                    If Ⅹ文をカットして配列にする(rCapStr(3), SDIV3, rsss, False) >= 5 Then
+                    If Ⅹ文をカットして配列にする(rCapStr(3), SDIV3, wValues, False) >= 5 Then
                         'TBOX のフォント
-                        Dim rFontName As String = rsss(1)
+                        Dim rFontName As String = wValues(1)
                         ' Size is clamped to 10 to 22, the range of the five sizes the font dialog
                         ' offers, so a saved 30 loads as 22.
-                        Dim rFontSize As Single = Math.Max(10, Math.Min(22, Val(rsss(2))))
-                        Dim rStyle As FontStyle = IIf(rsss(3), FontStyle.Bold, FontStyle.Regular) Or (TBOX.Font.Style And (FontStyle.Italic Or FontStyle.Underline))
+                        Dim rFontSize As Single = Math.Max(10, Math.Min(22, Val(wValues(2))))
+                        Dim rStyle As FontStyle = IIf(wValues(3), FontStyle.Bold, FontStyle.Regular) Or (TBOX.Font.Style And (FontStyle.Italic Or FontStyle.Underline))
                         gggbol = Ⅹコントロールフォント変更(TBOX, rFontName, rFontSize, rStyle)
-                        mTBOXSTDc背 = Val(rsss(4)) : mTBOXSTDc字 = Val(rsss(5)) : mTBOXIMEc背 = Val(rsss(6)) : mTBOXIMEc字 = Val(rsss(7))
+                        mTBOXSTDc背 = Val(wValues(4)) : mTBOXSTDc字 = Val(wValues(5)) : mTBOXIMEc背 = Val(wValues(6)) : mTBOXIMEc字 = Val(wValues(7))
                         TBOX_ImeModeChanged(Nothing, Nothing)
                     End If
 
@@ -385,11 +385,11 @@ Public Class 五clsMelbemex
                     gggstr = KCHG.PropartysRW(Open0_Save1, rCapStr(5))
                     gggstr = KBOD.PropartysRW(Open0_Save1, rCapStr(6))
 
-                    If Ⅹ文をカットして配列にする(rCapStr(7), SDIV3, rsss, False) = 4 Then
-                        KBODcurUB = Val(rsss(1))
-                        KBODcurUF = Val(rsss(2))
-                        KBODcurDB = Val(rsss(3))
-                        KBODcurDF = Val(rsss(4))
+                    If Ⅹ文をカットして配列にする(rCapStr(7), SDIV3, wValues, False) = 4 Then
+                        KBODcurUB = Val(wValues(1))
+                        KBODcurUF = Val(wValues(2))
+                        KBODcurDB = Val(wValues(3))
+                        KBODcurDF = Val(wValues(4))
                     End If
 
                     ' U1 and U2 captions go straight back into slots 9 and 10. The keys show them
@@ -399,13 +399,13 @@ Public Class 五clsMelbemex
                     sws(10).CapsStr = rCapStr(9)
 
 
-                    If Ⅹ文をカットして配列にする(rCapStr(10), SDIV3, rsss, False) = 3 Then
-                        Dim rFontName As String = rsss(1)
+                    If Ⅹ文をカットして配列にする(rCapStr(10), SDIV3, wValues, False) = 3 Then
+                        Dim rFontName As String = wValues(1)
                         ' The dictionary font size is clamped to 8 to 30.
-                        Dim rFontSize As Integer = Math.Max(8, Math.Min(30, Val(rsss(2))))
-                        Dim mFontBold As Boolean = CBool(rsss(3))
+                        Dim rFontSize As Integer = Math.Max(8, Math.Min(30, Val(wValues(2))))
+                        Dim rFontBold As Boolean = CBool(wValues(3))
 
-                        gggbol = JISHO.フォントを設定してください(rFontName, rFontSize, mFontBold, False)
+                        gggbol = JISHO.フォントを設定してください(rFontName, rFontSize, rFontBold, False)
                     End If
 
                     Call JISHO.JishoModeCange(JISHO.ReadMode, True, Nothing)
@@ -414,30 +414,30 @@ Public Class 五clsMelbemex
             Else
 
                 '色
-                mFRRR = mFRRR & ⅩColor構造体_to_色値(mParent.BackColor) & SDIV3 & ⅩColor構造体_to_色値(mParent.ForeColor) & SDIV4
+                wResult = wResult & ⅩColor構造体_to_色値(mParent.BackColor) & SDIV3 & ⅩColor構造体_to_色値(mParent.ForeColor) & SDIV4
 
                 '分割位置
-                mFRRR = mFRRR & SPRT.SplitterDistance & SDIV4
+                wResult = wResult & SPRT.SplitterDistance & SDIV4
 
                 'フォント
 
                 With TBOX.Font
-                    mFRRR = mFRRR & .Name & SDIV3 & .Size & SDIV3 & .Bold & SDIV3 & mTBOXSTDc背 & SDIV3 & mTBOXSTDc字 & SDIV3 & mTBOXIMEc背 & SDIV3 & mTBOXIMEc字 & SDIV3 & SDIV4
+                    wResult = wResult & .Name & SDIV3 & .Size & SDIV3 & .Bold & SDIV3 & mTBOXSTDc背 & SDIV3 & mTBOXSTDc字 & SDIV3 & mTBOXIMEc背 & SDIV3 & mTBOXIMEc字 & SDIV3 & SDIV4
                 End With
 
                 '部品
-                mFRRR = mFRRR & KEDT.PropartysRW(Open0_Save1, "") & SDIV4
-                mFRRR = mFRRR & KCHG.PropartysRW(Open0_Save1, "") & SDIV4
-                mFRRR = mFRRR & KBOD.PropartysRW(Open0_Save1, "") & SDIV4
+                wResult = wResult & KEDT.PropartysRW(Open0_Save1, "") & SDIV4
+                wResult = wResult & KCHG.PropartysRW(Open0_Save1, "") & SDIV4
+                wResult = wResult & KBOD.PropartysRW(Open0_Save1, "") & SDIV4
 
                 ' These are KBOD's own colours, not the 辞書 colours it may be showing at the
                 ' moment.
-                mFRRR = mFRRR & KBODcurUB & SDIV3 & KBODcurUF & SDIV3 & KBODcurDB & SDIV3 & KBODcurDF & SDIV3 & SDIV4
+                wResult = wResult & KBODcurUB & SDIV3 & KBODcurUF & SDIV3 & KBODcurDB & SDIV3 & KBODcurDF & SDIV3 & SDIV4
 
 
-                mFRRR = mFRRR & sws(9).CapsStr & SDIV4
+                wResult = wResult & sws(9).CapsStr & SDIV4
 
-                mFRRR = mFRRR & sws(10).CapsStr & SDIV4
+                wResult = wResult & sws(10).CapsStr & SDIV4
 
                 'フォント
                 Dim rFontName As String = ""
@@ -446,7 +446,7 @@ Public Class 五clsMelbemex
 
                 gggbol = JISHO.フォントデーターをください(rFontName, rFontSize, rFontBold)
 
-                mFRRR = mFRRR & rFontName & SDIV3 & rFontSize & SDIV3 & rFontBold & SDIV3 & SDIV4
+                wResult = wResult & rFontName & SDIV3 & rFontSize & SDIV3 & rFontBold & SDIV3 & SDIV4
 
                 ' Saving the layout also writes the dictionary's changed files.
                 JISHO.SaveAllChangedFile()
@@ -456,7 +456,7 @@ Public Class 五clsMelbemex
 
 
 
-            Return mFRRR
+            Return wResult
 
         Catch ex As Exception
             MsgBox("ERROR in PropartysRW()" & vbCrLf & ex.ToString)
