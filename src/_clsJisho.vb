@@ -930,8 +930,8 @@ err_Renamed:
                         If Left(lmw, 1) = hed Then
                             mJWD(lmID).wDX += 1
                             If mJWD(lmID).wDX > mJWD(lmID).arymax Then
-                                ' 100 is gcAdd, which grows wd in steps of 50.
-                                lmWDX = 100 : Call zJishoKomokuAryAddDel(lmWDX, lmID)
+                                ' gcAdd grows wd in steps of 50.
+                                lmWDX = gcAdd : Call zJishoKomokuAryAddDel(lmWDX, lmID)
                             End If
                             mJWD(lmID).wd(mJWD(lmID).wDX) = lmw
                         End If
@@ -1302,7 +1302,7 @@ err_Renamed:
                 ' replaced.
                 hs = Left(mJiEditText.Text, 100)
                 hs = ⅩStrChgOldStrNewStr(hs, vbCrLf, "~")
-                hs = ⅩStrChgOldStrNewStr(hs, ",", "、")
+                hs = ⅩStrChgOldStrNewStr(hs, c44, "、")
 
                 ' The new row goes before the selected row, which keeps "*" last.
                 mJiList.Items.Insert(mJiList.SelectedIndex, hs)

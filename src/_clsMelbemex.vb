@@ -1091,18 +1091,18 @@ JJJEXIT:
 
             ' Key 100 tells which kanji screen is showing: "あ" on the index of readings, "+" on a
             ' list of kanji. Other tables have other characters there and skip this block.
-            If caps = "あ" Or caps = "+" Then
-                If caps = "あ" Then
+            If caps = BtnCapRetあ Or caps = "+" Then
+                If caps = BtnCapRetあ Then
 
 
                     Select Case mCapChgstr2
                         Case caps
-                            mCapChgstr2 = "あ"
+                            mCapChgstr2 = tagあ
                             mNewTag = mCapChgstr2
                         ' On the index, a blank key reloads the index itself, and the "あ" on key
                         ' 100 switches to hiragana.
                         Case " "
-                            mCapChgstr2 = "漢"
+                            mCapChgstr2 = tag漢
                             mNewTag = mCapChgstr2
                         Case Else
 
@@ -1163,7 +1163,7 @@ JJJEXIT:
 
 
                 ElseIf caps = "+" And (mCapChgstr2 = " " Or mCapChgstr2 = caps) Then
-                    mCapChgstr2 = "漢"
+                    mCapChgstr2 = tag漢
                     mNewTag = mCapChgstr2
 
                 End If
@@ -1244,7 +1244,7 @@ JJJEXIT:
                 ' Leaving the kanji index through its "あ" key changes the mode without a click on
                 ' the mode column, so button 2 is pressed here to keep the column in step. That
                 ' press runs KCHG_StaticStateChanged again.
-                If MelbemexMode = "あ" Then
+                If MelbemexMode = tagあ Then
                     KCHG.ButtonPushUpDown(2) = True
                     KBOD.Draw(0)
                 Else
@@ -1480,7 +1480,7 @@ JJJEXIT:
     Private Sub KCHG_StaticStateChanged(ByVal Index As Integer, ByVal BtnText As String, ByVal UpFalse_DownTrue As Boolean, ByVal OnColorChgFromDlg As Boolean) Handles KCHG.StaticStateChanged
         Dim rOldMode As String = MelbemexMode
         If UpFalse_DownTrue Then MelbemexMode = BtnText
-        If UpFalse_DownTrue Then m漢字モード = (BtnText = "漢")
+        If UpFalse_DownTrue Then m漢字モード = (BtnText = tag漢)
 
         If UpFalse_DownTrue Then zInpSwChange(KCHG, Index, BtnText)
 
